@@ -45,7 +45,7 @@ Public Class Form1
 		' IIF(ISNULL(...)) turns a null media type into '', so the String conversion in the
 		' loop does not fail on DBNull.
 		str = "SELECT 登録番号,IIF(ISNULL(媒体種別),'',媒体種別) AS 媒体種別1 "
-		str = str & "FROM T＿図書"
+		str = str & "FROM Ｔ＿図書"
 
 		Try
 			Dim Constr As String

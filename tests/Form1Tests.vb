@@ -60,6 +60,20 @@ Public Class Form1Tests
 		Return Application.OpenForms.Cast(Of Form)().LastOrDefault(Function(form) Not form.InvokeRequired)
 	End Function
 
+	' Runs SQL on the SQLite file that stands for the .mdb; returns the first column of its rows.
+	Private Shared Function Query(mdb As String, sql As String) As List(Of String)
+		Dim rows As New List(Of String)
+		Using connection As New Mono.Data.Sqlite.SqliteConnection("Data Source=" & mdb)
+			connection.Open()
+			Using reader = New Mono.Data.Sqlite.SqliteCommand(sql, connection).ExecuteReader()
+				While reader.Read()
+					rows.Add(reader.GetString(0))
+				End While
+			End Using
+		End Using
+		Return rows
+	End Function
+
 	Private Shared Sub Click(form As Form, button As String)
 		CType(form.Controls(button), Button).PerformClick()
 	End Sub
@@ -93,5 +107,33 @@ Public Class Form1Tests
 	<Fact>
 	Public Sub CloseClosesTheWindow()
 		RunMain(Sub(form) Click(form, "but_Cancel"))
+	End Sub
+
+	<Fact>
+	Public Sub GoSplitsEachMediaTypeWithAColon()
+		Dim mdb = IO.Path.ChangeExtension(IO.Path.GetTempFileName(), ".mdb")
+		Query(mdb, "CREATE TABLE Ｔ＿図書 (登録番号 TEXT, 媒体種別CD TEXT, 媒体種別 TEXT);" &
+			"INSERT INTO Ｔ＿図書 (登録番号, 媒体種別) VALUES ('1', '01:図書'), ('2', 'CD'), ('3', NULL), ('4', 'A:B:C')")
+		RunMain(Sub(form)
+					form.Controls("lbl_Path").Text = mdb
+					Click(form, "but_Go")
+					Assert.Equal(4, CType(form.Controls("ProgressBar1"), ProgressBar).Value)
+					form.Close()
+				End Sub)
+		Assert.Equal({"終了確認"}, Captions)
+		Assert.Equal({"'01' '図書'", "NULL 'CD'", "NULL NULL", "'A' 'B'"},
+			Query(mdb, "SELECT quote(媒体種別CD) || ' ' || quote(媒体種別) FROM Ｔ＿図書 ORDER BY 登録番号"))
+	End Sub
+
+	<Fact>
+	Public Sub GoOnNoDatabaseShowsTheErrorAndGoesOn()
+		RunMain(Sub(form)
+					form.Controls("lbl_Path").Text = IO.Path.Combine(IO.Path.GetTempPath(), "none.mdb")
+					Click(form, "but_Go")
+					Assert.True(form.Visible)
+					form.Close()
+				End Sub)
+		Assert.NotEmpty(Captions)
+		Assert.All(Captions, Sub(caption) Assert.Equal("エラー", caption))
 	End Sub
 End Class
