@@ -66,8 +66,8 @@ Namespace Global.System.Data.OleDb
 		Private ReadOnly Rows As New List(Of Object())
 		Private Row As Integer = -1
 
-		' Jet lets another connection write while this reader is open; SQLite would lock the file
-		' until the reader closes, so the rows are all read here and the SQLite reader closed.
+		' Jet lets another connection write while this reader is open; SQLite keeps the file locked
+		' while rows are left to read, so the rows are all read here and the SQLite reader closed.
 		Friend Sub New(reader As SqliteDataReader)
 			For i = 0 To reader.FieldCount - 1
 				Names.Add(reader.GetName(i))
