@@ -35,9 +35,10 @@ Public Class Form1
 		Dim cmAccdb As New OleDbCommand()							' データベース用コマンド
 		Dim str As String											' SQLステートメント
 
-		syCount()
+		If syCount() = False Then Exit Sub
 
 		ProgressBar1.Minimum = 0
+		ProgressBar1.Value = 0
 		' syCount must run first, because Value rises by one per row read and may not pass
 		' Maximum.
 		ProgressBar1.Maximum = Count
@@ -67,12 +68,11 @@ Public Class Form1
 				If HasString(CType(drAccdb!媒体種別1, String), ":") = True Then
 					' Each update opens its own connection while this reader's connection
 					' stays open.
-					SplitBaitai(CType(drAccdb!登録番号, String), CType(drAccdb!媒体種別1, String))
+					If SplitBaitai(CType(drAccdb!登録番号, String), CType(drAccdb!媒体種別1, String)) = False Then Exit Sub
 				End If
 
 				ProgressBar1.Value += 1
 			Loop
-			Me.Cursor = Cursors.Default
 
 			' 終了メッセージ表示する
 			MessageBox.Show("処理は正常に終了しました。", "終了確認", MessageBoxButtons.OK)
@@ -83,6 +83,7 @@ Public Class Form1
 			End If
 			cnAccdb.Close()
 		Finally
+			Me.Cursor = Cursors.Default
 			' データベース切断
 			If drAccdb IsNot Nothing Then
 				drAccdb.Close()
@@ -130,6 +131,7 @@ Public Class Form1
 		Catch ex As Exception
 			MessageBox.Show(ex.ToString, "エラー", MessageBoxButtons.OK)
 			cnAccdb.Close()
+			Return False
 		Finally
 			' データベース切断
 			If cnAccdb IsNot Nothing Then
@@ -137,7 +139,7 @@ Public Class Form1
 			End If
 		End Try
 
-		Return Nothing
+		Return True
 	End Function
 	'＝＝＝＝＝＝＝＝＝＝＝＝＝＝＝＝＝＝＝＝＝＝＝＝＝＝＝＝＝＝＝＝＝＝＝＝
 	'
@@ -159,7 +161,7 @@ Public Class Form1
 	' プロシージャ　：レコードカウント
 	'
 	'＝＝＝＝＝＝＝＝＝＝＝＝＝＝＝＝＝＝＝＝＝＝＝＝＝＝＝＝＝＝＝＝＝＝＝＝
-	Private Sub syCount()
+	Private Function syCount() As Boolean
 		Dim cnAccdb As New OleDbConnection()						' データベース用コネクション
 		Dim drAccdb As OleDbDataReader								' データベース用DataReader
 		Dim cmAccdb As New OleDbCommand()							' データベース用コマンド
@@ -190,6 +192,7 @@ Public Class Form1
 		Catch ex As Exception
 			MessageBox.Show(ex.ToString, "エラー", MessageBoxButtons.OK)
 			cnAccdb.Close()
+			Return False
 		Finally
 			' データベース切断
 			If drAccdb IsNot Nothing Then
@@ -199,7 +202,9 @@ Public Class Form1
 				cnAccdb.Close()
 			End If
 		End Try
-	End Sub
+
+		Return True
+	End Function
 	'＝＝＝＝＝＝＝＝＝＝＝＝＝＝＝＝＝＝＝＝＝＝＝＝＝＝＝＝＝＝＝＝＝＝＝＝
 	'
 	' プロシージャ　：ファイル選択イベント

@@ -117,10 +117,11 @@ Public Class Form1Tests
 		RunMain(Sub(form)
 					form.Controls("lbl_Path").Text = mdb
 					Click(form, "but_Go")
+					Click(form, "but_Go")
 					Assert.Equal(4, CType(form.Controls("ProgressBar1"), ProgressBar).Value)
 					form.Close()
 				End Sub)
-		Assert.Equal({"終了確認"}, Captions)
+		Assert.Equal({"終了確認", "終了確認"}, Captions)
 		Assert.Equal({"'01' '図書'", "NULL 'CD'", "NULL NULL", "'A' 'B'"},
 			Query(mdb, "SELECT quote(媒体種別CD) || ' ' || quote(媒体種別) FROM Ｔ＿図書 ORDER BY 登録番号"))
 	End Sub
