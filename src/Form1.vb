@@ -101,7 +101,7 @@ Public Class Form1
 	Private Function SplitBaitai(ByVal IN_登録番号 As String, ByVal IN_媒体種別 As String)
 		Dim cnAccdb As New OleDbConnection()						' データベース用コネクション
 		Dim cmAccdb As New OleDbCommand()							' データベース用コマンド
-		Dim Baitai As String										' 媒体種別文字列
+		Dim Constr As String										' 接続文字列
 		Dim baitai_string() As String								' 媒体種別分割配列
 		Dim str As String											' SQLステートメント
 
@@ -114,9 +114,9 @@ Public Class Form1
 		str = str & "WHERE Ｔ＿図書.登録番号 = ?"
 
 		Try
-			Baitai = "Provider=Microsoft.Jet.OLEDB.4.0; Data Source=" & lbl_Path.Text
+			Constr = "Provider=Microsoft.Jet.OLEDB.4.0; Data Source=" & lbl_Path.Text
 			' データベース・コマンド
-			cnAccdb.ConnectionString = Baitai
+			cnAccdb.ConnectionString = Constr
 			cmAccdb.Connection = cnAccdb
 			cmAccdb.CommandText = str
 			' OLE DB binds ? markers by position, not by name, so these must be added as code,
