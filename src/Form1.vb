@@ -98,7 +98,7 @@ Public Class Form1
 	' プロシージャ　：媒体種別分割
 	'
 	'＝＝＝＝＝＝＝＝＝＝＝＝＝＝＝＝＝＝＝＝＝＝＝＝＝＝＝＝＝＝＝＝＝＝＝＝
-	Private Function SplitBaitai(ByVal IN_登録番号 As String, ByVal IN_媒体種別 As String)
+	Private Function SplitBaitai(ByVal IN_登録番号 As String, ByVal IN_媒体種別 As String) As Boolean
 		Dim cnAccdb As New OleDbConnection()						' データベース用コネクション
 		Dim cmAccdb As New OleDbCommand()							' データベース用コマンド
 		Dim Constr As String										' 接続文字列
